@@ -22,9 +22,7 @@ Module modINI
     Public Sub writeIni(ByVal iniFileName As String, ByVal Section As String, ByVal ParamName As String, ByVal ParamVal As String)
 
         '# Edit Value in ini file
-        Dim x As Int32
-        x = WritePrivateProfileString(Section, ParamName, ParamVal, iniFileName)
-        If x = 0 Then Throw New ComponentModel.Win32Exception()
+        If WritePrivateProfileString(Section, ParamName, ParamVal, iniFileName) = 0 Then Throw New ComponentModel.Win32Exception()
     End Sub
 
     Public Function ReadIni(ByVal IniFileName As String, ByVal Section As String, ByVal ParamName As String, ByVal ParamDefault As String) As String
